@@ -107,7 +107,7 @@ Public Class frmDesigner
     ''' <summary>
     ''' Draw the XML layout in the tree and text tabs
     ''' </summary>
-    Private Sub designerTab_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub designerTab_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles designerTab.SelectedIndexChanged
         xmlTree.Nodes.Clear()
         txtLayoutXml.Text = ""
 
@@ -279,7 +279,7 @@ Public Class frmDesigner
             frmParent.ClearToolboxSelection()
         End If
 
-        Dim ctrl As Control = CType(e.Component, Control)
+        Dim ctrl As Control = TryCast(e.Component, Control)
         If ctrl IsNot Nothing Then
             ' This handler is paired with the RemoveHandler in ComponentRemoved.
             AddHandler ctrl.Click, AddressOf OnControlClick
@@ -289,7 +289,7 @@ Public Class frmDesigner
     End Sub
 
     Private Sub m_FormDesigner_ComponentRemoved(ByVal sender As Object, ByVal e As System.ComponentModel.Design.ComponentEventArgs) Handles m_FormDesigner.ComponentRemoved
-        Dim ctrl As Control = CType(e.Component, Control)
+        Dim ctrl As Control = TryCast(e.Component, Control)
         If ctrl IsNot Nothing Then
             ' This detaches the handler added when the component was placed.
             RemoveHandler ctrl.Click, AddressOf OnControlClick

@@ -164,6 +164,7 @@ Public Class frmMDI
 		Dim frm As frmDesigner = New frmDesigner()
 		frm.MdiParent = Me
 		frm.NewForm(m_newFormCounter)
+		m_newFormCounter += 1
 		' Hands the toolbox's current tool to the new designer, so a tool picked before File
 		' New applies to it.
 		UpdateCurrentTool(frm.Designer)
@@ -774,7 +775,9 @@ Public Class frmMDI
 			If (Not (t) Is Nothing) Then
 				Dim ta As ToolboxBitmapAttribute = CType(TypeDescriptor.GetAttributes(t)(GetType(ToolboxBitmapAttribute)), ToolboxBitmapAttribute)
 				If (Not (ta) Is Nothing) Then
-					newImage = CType(ta.GetImage(t), Bitmap)
+					' GetImage can return Nothing (Mono does for every framework type); a blank
+					' image keeps the item's index in step.
+					newImage = If(CType(ta.GetImage(t), Bitmap), New Bitmap(16, 16))
 					m_toolboxIcons.Images.Add(newImage)
 					' Images are appended, so the newest one is always at Count - 1. Types
 					' without a ToolboxBitmapAttribute get no image index.

@@ -431,7 +431,7 @@ namespace Fenveza.Win.Demo.Scripting
 						vbs.AddCode(script);
 						// eval the function, if it exists
 						vbs.GetType().InvokeMember("Run", 
-							BindingFlags.InvokeMethod | BindingFlags.Public | BindingFlags.Static | BindingFlags.IgnoreCase, 
+							BindingFlags.InvokeMethod | BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase, 
 							null, vbs, new object[] { functionName });  
 					}
 					catch (Exception ex)

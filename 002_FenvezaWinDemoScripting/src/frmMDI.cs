@@ -969,7 +969,9 @@ namespace Fenveza.Win.Demo.Scripting
                 
                     if (attr != null)
                     {
-                        bitmap = (Bitmap)attr.GetImage(type);
+                        // GetImage can return null (Mono does for every framework type); a
+                        // blank image keeps the item's index in step.
+                        bitmap = (Bitmap)attr.GetImage(type) ?? new Bitmap(16, 16);
                         
                         m_toolboxIcons.Images.Add(bitmap);
                         listItem.ImageIndex = m_toolboxIcons.Images.Count - 1;
