@@ -379,6 +379,19 @@ namespace Fenveza.Win.Designer
 
 		#endregion
 
+		/// <summary>
+		/// Placed controls keep their layout coordinates when the host window scales itself.
+		/// </summary>
+		protected override void ScaleCore(float dx, float dy)
+		{
+			Rectangle[] bounds = new Rectangle[Controls.Count];
+			for (int i = 0; i < bounds.Length; i++)
+				bounds[i] = Controls[i].Bounds;
+			base.ScaleCore(dx, dy);
+			for (int i = 0; i < bounds.Length; i++)
+				Controls[i].Bounds = bounds[i];
+		}
+
 		#region Mouse, painting and parent
 
 		private void HookMouseDown(Control control)

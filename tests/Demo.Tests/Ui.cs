@@ -79,7 +79,10 @@ namespace Demo.Tests
 						timer.Stop();
 						FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
 						shown = text == null ? form.Text : (string)text.GetValue(form);
-						form.DialogResult = result;
+						if (text == null && form.AcceptButton != null)
+							((Button)form.AcceptButton).PerformClick(); // a file dialog takes its name only from its own OK button
+						else
+							form.DialogResult = result;
 						break;
 					}
 			};

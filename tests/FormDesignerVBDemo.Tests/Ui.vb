@@ -62,7 +62,12 @@ Public Module Ui
                                            timer.Stop()
                                            Dim text As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                            shown = If(text Is Nothing, frm.Text, CStr(text.GetValue(frm)))
-                                           frm.DialogResult = result
+                                           If text Is Nothing AndAlso frm.AcceptButton IsNot Nothing Then
+                                               ' A file dialog takes its name only from its own OK button.
+                                               CType(frm.AcceptButton, Button).PerformClick()
+                                           Else
+                                               frm.DialogResult = result
+                                           End If
                                            Exit For
                                        End If
                                    Next
