@@ -68,6 +68,14 @@ namespace Demo.Tests
 		/// </summary>
 		public static string Answer(DialogResult result, Action action)
 		{
+			return Answer(result, action, null);
+		}
+
+		/// <summary>
+		/// As Answer, with read giving what the modal window shows (and may change it first).
+		/// </summary>
+		public static string Answer(DialogResult result, Action action, Func<Form, string> read)
+		{
 			string shown = null;
 			Timer timer = new Timer();
 			timer.Interval = 50;
@@ -78,7 +86,7 @@ namespace Demo.Tests
 					{
 						timer.Stop();
 						FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-						shown = text == null ? form.Text : (string)text.GetValue(form);
+						shown = read != null ? read(form) : text == null ? form.Text : (string)text.GetValue(form);
 						if (text == null && form.AcceptButton != null)
 							((Button)form.AcceptButton).PerformClick(); // a file dialog takes its name only from its own OK button
 						else
