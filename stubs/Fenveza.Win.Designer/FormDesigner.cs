@@ -1,7 +1,9 @@
 // Stand-in for the form-designer control library: the FormDesigner control, written from what
 // the three demos call. Placed controls are children of the surface; other components are kept
 // in Container and drawn as named boxes in a strip along the bottom. Undo steps are layout
-// snapshots taken before each change.
+// snapshots taken before each change. A click in design mode, and each Edit and Format command,
+// focuses the surface (a toolbar click may have taken the focus), so the window that holds it
+// stays the active control of its frame.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -44,10 +46,15 @@ namespace Fenveza.Win.Designer
 		public event DeserializeComponentEventHandler DeserializeForm;
 		public event DeserializeComponentEventHandler DeserializeComponent;
 
+		static FormDesigner()
+		{
+			Application.AddMessageFilter(new DesignClickFilter());
+		}
+
 		public FormDesigner()
 		{
 			m_container = new DesignContainer(this);
-			SetStyle(ControlStyles.ResizeRedraw, true);
+			SetStyle(ControlStyles.ResizeRedraw | ControlStyles.Selectable, true);
 		}
 
 		#region Properties
@@ -283,11 +290,13 @@ namespace Fenveza.Win.Designer
 
 		public void Undo()
 		{
+			Focus();
 			Restore(m_undo, m_redo);
 		}
 
 		public void Redo()
 		{
+			Focus();
 			Restore(m_redo, m_undo);
 		}
 
@@ -357,6 +366,7 @@ namespace Fenveza.Win.Designer
 
 		public void SelectAllComponents()
 		{
+			Focus();
 			List<IComponent> all = new List<IComponent>();
 			foreach (IComponent component in m_container.Components)
 				all.Add(component);
@@ -401,10 +411,38 @@ namespace Fenveza.Win.Designer
 				HookMouseDown(child);
 		}
 
+		/// <summary>
+		/// In design mode a mouse button on a placed control selects it and goes no further, so
+		/// the control does not act (a check box does not toggle).
+		/// </summary>
+		private class DesignClickFilter : IMessageFilter
+		{
+			private const int WM_LBUTTONDOWN = 0x201;
+			private const int WM_MBUTTONDBLCLK = 0x209;
+
+			public bool PreFilterMessage(ref Message m)
+			{
+				if (m.Msg < WM_LBUTTONDOWN || m.Msg > WM_MBUTTONDBLCLK)
+					return false;
+				for (Control control = Control.FromChildHandle(m.HWnd); control != null; control = control.Parent)
+				{
+					FormDesigner designer = control.Parent as FormDesigner;
+					if (designer != null && designer.m_mode == ModeOption.Design)
+					{
+						if (m.Msg == WM_LBUTTONDOWN)
+							designer.OnPlacedMouseDown(control, null);
+						return true;
+					}
+				}
+				return false;
+			}
+		}
+
 		private void OnPlacedMouseDown(object sender, MouseEventArgs e)
 		{
 			if (m_mode != ModeOption.Design)
 				return;
+			Focus();
 			Control control = (Control)sender;
 			while (control.Parent != null && control.Parent != this)
 				control = control.Parent;
@@ -416,6 +454,7 @@ namespace Fenveza.Win.Designer
 			base.OnMouseDown(e);
 			if (m_mode != ModeOption.Design || e.Button != MouseButtons.Left)
 				return;
+			Focus();
 			List<IComponent> tray = TrayComponents();
 			for (int i = 0; i < tray.Count; i++)
 				if (TrayRectangle(i).Contains(e.Location))
@@ -649,6 +688,7 @@ namespace Fenveza.Win.Designer
 
 		public void CopySelectedComponentsToClipboard()
 		{
+			Focus();
 			if (m_selection.Count > 0)
 				Clipboard.SetText(BuildLayout(m_selection).OuterXml);
 		}
@@ -664,6 +704,7 @@ namespace Fenveza.Win.Designer
 		/// </summary>
 		public void PasteComponentsFromClipboard()
 		{
+			Focus();
 			XmlDocument layout = ClipboardLayout();
 			if (layout == null)
 				throw new InvalidOperationException("The clipboard holds no layout to paste.");
@@ -688,6 +729,7 @@ namespace Fenveza.Win.Designer
 
 		public void DeleteSelectedComponents()
 		{
+			Focus();
 			if (m_selection.Count == 0)
 				return;
 			IComponent[] doomed = m_selection.ToArray();
@@ -704,6 +746,7 @@ namespace Fenveza.Win.Designer
 		/// </summary>
 		public void EditTabOrder()
 		{
+			Focus();
 			List<Control> controls = new List<Control>();
 			foreach (Control control in Controls)
 				controls.Add(control);
@@ -728,6 +771,7 @@ namespace Fenveza.Win.Designer
 
 		public void AdjustSelectedComponentsAlignment(AlignCommand command)
 		{
+			Focus();
 			List<Control> controls = SelectedControls();
 			if (controls.Count == 0)
 				return;
@@ -758,6 +802,7 @@ namespace Fenveza.Win.Designer
 
 		public void AdjustSelectedComponentsSize(SizingCommand command)
 		{
+			Focus();
 			List<Control> controls = SelectedControls();
 			if (controls.Count == 0)
 				return;
@@ -784,6 +829,7 @@ namespace Fenveza.Win.Designer
 		/// </summary>
 		public void AdjustSelectedComponentsSpacing(SpacingCommand command)
 		{
+			Focus();
 			bool vertical = command >= SpacingCommand.VertConcatenate;
 			SpacingCommand kind = vertical ? (SpacingCommand)(command - SpacingCommand.VertConcatenate) : command;
 			List<Control> controls = SelectedControls();
@@ -845,6 +891,7 @@ namespace Fenveza.Win.Designer
 
 		private void Reorder(bool toFront)
 		{
+			Focus();
 			List<Control> controls = SelectedControls();
 			if (controls.Count == 0)
 				return;

@@ -109,18 +109,8 @@ namespace Demo.Tests
 				Ui.Place(mdi, "Button", 40, 30);
 				string path = Ui.TempFile();
 				frm.SaveAs(path);
-				TextWriter console = Console.Out;
-				StringWriter output = new StringWriter();
-				Console.SetOut(output);
-				try
-				{
-					frm.LoadLayout(path, false);
-				}
-				finally
-				{
-					Console.SetOut(console);
-				}
-				Assert.Equal(">>>>>>>> Component custom property restored." + Environment.NewLine + ">>>>>>>> Form custom property restored." + Environment.NewLine, output.ToString());
+				Assert.Equal(">>>>>>>> Component custom property restored." + Environment.NewLine + ">>>>>>>> Form custom property restored." + Environment.NewLine,
+					Ui.ConsoleOutput(() => frm.LoadLayout(path, false)));
 			}
 		}
 

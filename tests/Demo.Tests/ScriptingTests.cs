@@ -158,18 +158,8 @@ namespace Demo.Tests
 				string layout = File.ReadAllText(path);
 				Assert.Contains("name=\"FormLevelCustomProperty\"", layout);
 				Assert.Contains(">test</Property>", layout);
-				TextWriter console = Console.Out;
-				StringWriter output = new StringWriter();
-				Console.SetOut(output);
-				try
-				{
-					frm.LoadLayout(path, false);
-				}
-				finally
-				{
-					Console.SetOut(console);
-				}
-				Assert.Equal(">>>>>>>> Component custom property restored." + Environment.NewLine + ">>>>>>>> Form custom property restored." + Environment.NewLine, output.ToString());
+				Assert.Equal(">>>>>>>> Component custom property restored." + Environment.NewLine + ">>>>>>>> Form custom property restored." + Environment.NewLine,
+					Ui.ConsoleOutput(() => frm.LoadLayout(path, false)));
 			}
 		}
 

@@ -101,6 +101,25 @@ namespace Demo.Tests
 			return shown;
 		}
 
+		/// <summary>
+		/// What action writes to the console.
+		/// </summary>
+		public static string ConsoleOutput(Action action)
+		{
+			TextWriter console = Console.Out;
+			StringWriter output = new StringWriter();
+			Console.SetOut(output);
+			try
+			{
+				action();
+			}
+			finally
+			{
+				Console.SetOut(console);
+			}
+			return output.ToString();
+		}
+
 		public static string TempFile()
 		{
 			return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
