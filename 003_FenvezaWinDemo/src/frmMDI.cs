@@ -235,6 +235,7 @@ namespace Fenveza.Win.Demo
 			this.Menu = this.m_mainMenu;
 			this.Name = "frmMDI";
 			this.Text = "Form Designer CSharp Demo Application";
+			this.MdiChildActivate += new System.EventHandler(this.frmMDI_MdiChildActivate);
 			this.m_toolBoxBg.ResumeLayout(false);
 			this.m_PropertyWindowBg.ResumeLayout(false);
 			this.ResumeLayout(false);
@@ -469,5 +470,17 @@ namespace Fenveza.Win.Demo
 				UpdateCurrentTool(ActiveDesignerForm.Designer);
 		}
 		#endregion
+
+		/// <summary>
+		/// The panels show only while the newly active window is designing.
+		/// </summary>
+		private void frmMDI_MdiChildActivate(object sender, EventArgs e)
+		{
+			if (ActiveDesignerForm != null)
+			{
+				m_toolBoxBg.Visible = ActiveDesignerForm.Designing;
+				m_PropertyWindowBg.Visible = ActiveDesignerForm.Designing;
+			}
+		}
 	}
 }
