@@ -57,6 +57,16 @@ namespace Fenveza.Win.Designer
 			SetStyle(ControlStyles.ResizeRedraw | ControlStyles.Selectable, true);
 		}
 
+		/// <summary>
+		/// The placed components go with the surface, non-visual ones (a running Timer) included.
+		/// </summary>
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing)
+				m_container.Dispose();
+			base.Dispose(disposing);
+		}
+
 		#region Properties
 
 		public new IContainer Container
