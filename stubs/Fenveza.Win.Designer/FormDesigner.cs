@@ -208,6 +208,17 @@ namespace Fenveza.Win.Designer
 			return component is Control && ((Control)component).Parent == this;
 		}
 
+		/// <summary>
+		/// A copy of Container's components, in the order placed.
+		/// </summary>
+		private List<IComponent> AllComponents()
+		{
+			List<IComponent> all = new List<IComponent>();
+			foreach (IComponent component in m_container.Components)
+				all.Add(component);
+			return all;
+		}
+
 		private List<IComponent> TrayComponents()
 		{
 			List<IComponent> tray = new List<IComponent>();
@@ -318,9 +329,7 @@ namespace Fenveza.Win.Designer
 			XmlDocument layout = new XmlDocument();
 			layout.LoadXml(from.Pop());
 			LoadDocument(layout);
-			m_dirty = true;
-			if (ComponentChanged != null)
-				ComponentChanged(this, new ComponentChangedEventArgs(this, TypeDescriptor.GetProperties(this)["Controls"], null, null));
+			SurfaceChanged();
 		}
 
 		#endregion
@@ -377,9 +386,7 @@ namespace Fenveza.Win.Designer
 		public void SelectAllComponents()
 		{
 			Focus();
-			List<IComponent> all = new List<IComponent>();
-			foreach (IComponent component in m_container.Components)
-				all.Add(component);
+			List<IComponent> all = AllComponents();
 			SetSelection(all, all.Count > 0 ? all[0] : null);
 		}
 
@@ -538,10 +545,7 @@ namespace Fenveza.Win.Designer
 
 		public XmlDocument SaveLayout()
 		{
-			List<IComponent> all = new List<IComponent>();
-			foreach (IComponent component in m_container.Components)
-				all.Add(component);
-			return BuildLayout(all);
+			return BuildLayout(AllComponents());
 		}
 
 		public void SaveLayout(string filename)
@@ -624,10 +628,7 @@ namespace Fenveza.Win.Designer
 			m_loading = true;
 			try
 			{
-				List<IComponent> old = new List<IComponent>();
-				foreach (IComponent component in m_container.Components)
-					old.Add(component);
-				foreach (IComponent component in old)
+				foreach (IComponent component in AllComponents())
 					RemoveComponent(component);
 				LoadComponents(layout.DocumentElement, false);
 				if (DeserializeForm != null)
