@@ -430,7 +430,10 @@ namespace Fenveza.Win.Designer
 
 		/// <summary>
 		/// In design mode a mouse button on a placed control selects it and goes no further, so
-		/// the control does not act (a check box does not toggle).
+		/// the control does not act (a check box does not toggle). While a menu is open Mono hands
+		/// the button-down to the control itself, past this filter, and the control takes the
+		/// capture: its other mouse-button messages then reach it moved off the control, so that it
+		/// lets go of the mouse without acting.
 		/// </summary>
 		private class DesignClickFilter : IMessageFilter
 		{
@@ -441,13 +444,19 @@ namespace Fenveza.Win.Designer
 			{
 				if (m.Msg < WM_LBUTTONDOWN || m.Msg > WM_MBUTTONDBLCLK)
 					return false;
-				for (Control control = Control.FromChildHandle(m.HWnd); control != null; control = control.Parent)
+				Control target = Control.FromChildHandle(m.HWnd);
+				for (Control control = target; control != null; control = control.Parent)
 				{
 					FormDesigner designer = control.Parent as FormDesigner;
 					if (designer != null && designer.m_mode == ModeOption.Design)
 					{
 						if (m.Msg == WM_LBUTTONDOWN)
 							designer.OnPlacedMouseDown(control, null);
+						else if (target.Capture)
+						{
+							Message moved = Message.Create(m.HWnd, m.Msg, m.WParam, new IntPtr(-1));
+							target.WindowTarget.OnMessage(ref moved);
+						}
 						return true;
 					}
 				}

@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.IO
+Imports System.Reflection
 Imports Fenveza.Win.Designer
 
 ''' <summary>
@@ -46,6 +47,28 @@ Public Class DesignerTests
             MouseDownAt(designer, 300, 10)
             Assert.Equal("Properties - FormDesigner", mdi.PropertyGridCaption)
             Assert.Same(designer, mdi.m_propertyGrid.SelectedObject)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AClickThatAnOpenMenuHandsOnSelectsWithoutActingAndLetsTheMouseGo()
+        Using mdi As frmMDI = StartMdi()
+            Dim designer As FormDesigner = NewDesigner(mdi).Designer
+            Dim box As CheckBox = Place(mdi, "CheckBox", 40, 30)
+            MouseDownAt(designer, 300, 10)
+            ' While a menu is open, Mono sends the button-down straight to the control under the
+            ' mouse; the button-up comes through the message loop.
+            Dim xplat As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+            Dim msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Static
+            Dim types As Type() = {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}
+            Dim point As New IntPtr(5 * &H10001)
+            xplat.GetMethod("SendMessage", flags, Nothing, types, Nothing).Invoke(Nothing, New Object() {box.Handle, [Enum].ToObject(msg, &H201), New IntPtr(1), point})
+            xplat.GetMethod("PostMessage", flags, Nothing, types, Nothing).Invoke(Nothing, New Object() {box.Handle, [Enum].ToObject(msg, &H202), IntPtr.Zero, point})
+            Idle()
+            Assert.Same(box, designer.PrimarySelection)
+            Assert.False(box.Checked)
+            Assert.False(box.Capture)
         End Using
     End Sub
 
