@@ -12,18 +12,10 @@ namespace Demo.Tests
 	/// </summary>
 	public class PlainTests
 	{
-		private static frmMDI Start()
-		{
-			frmMDI mdi = new frmMDI();
-			mdi.Show();
-			Ui.Click(mdi, "mnuFileNew");
-			return mdi;
-		}
-
 		[Fact]
 		public void FileCommandsSaveOpenAndPromptOnClose()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				frmDesigner frm = (frmDesigner)mdi.ActiveMdiChild;
 				Ui.Place(mdi, "Button", 40, 30);
@@ -54,7 +46,7 @@ namespace Demo.Tests
 		[Fact]
 		public void PlacedControlsAreSelectedAndNamedInThePanelCaption()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				Control button = (Control)Ui.Place(mdi, "Button", 40, 30);
 				Assert.Equal("Properties - button1", mdi.PropertyGridCaption);
@@ -70,7 +62,7 @@ namespace Demo.Tests
 		[Fact]
 		public void TreeAndXmlTabsShowTheLayout()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				Ui.Place(mdi, "Button", 40, 30);
 				frmDesigner frm = (frmDesigner)mdi.ActiveMdiChild;
@@ -87,7 +79,7 @@ namespace Demo.Tests
 		[Fact]
 		public void PreviewModeReportsClicksAndDesignerModeSelects()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				Control button = (Control)Ui.Place(mdi, "Button", 40, 30);
 				Ui.Click(mdi, "mnuModePreview");
@@ -103,7 +95,7 @@ namespace Demo.Tests
 		[Fact]
 		public void CustomPropertiesAreWrittenAndReadBack()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				frmDesigner frm = (frmDesigner)mdi.ActiveMdiChild;
 				Ui.Place(mdi, "Button", 40, 30);
@@ -117,7 +109,7 @@ namespace Demo.Tests
 		[Fact]
 		public void HelpAboutSetsTheToolTip()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				ToolTip tip = (ToolTip)Ui.Place(mdi, "ToolTip", 200, 30);
 				Control button = (Control)Ui.Place(mdi, "Button", 40, 30);

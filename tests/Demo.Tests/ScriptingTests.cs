@@ -15,14 +15,6 @@ namespace Demo.Tests
 	/// </summary>
 	public class ScriptingTests
 	{
-		private static frmMDI Start()
-		{
-			frmMDI mdi = new frmMDI();
-			mdi.Show();
-			Ui.Click(mdi, "mnuFileNew");
-			return mdi;
-		}
-
 		private static frmDesigner Active(frmMDI mdi)
 		{
 			return (frmDesigner)mdi.ActiveMdiChild;
@@ -54,7 +46,7 @@ namespace Demo.Tests
 		[Fact]
 		public void FileCommandsSaveOpenAndPromptOnClose()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				frmDesigner frm = Active(mdi);
 				Ui.Place(mdi, "CButton", 40, 30);
@@ -82,7 +74,7 @@ namespace Demo.Tests
 		[Fact]
 		public void ScriptableControlsArePlacedAndEditedInTheGridNameIncluded()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				CButton button = (CButton)Ui.Place(mdi, "CButton", 40, 30);
 				Assert.IsType<CCheckBox>(Ui.Place(mdi, "CCheckBox", 40, 90));
@@ -101,7 +93,7 @@ namespace Demo.Tests
 		[Fact]
 		public void ScriptEditorIsSeededWithTheClickSubAndKeepsTheEditedText()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				CButton button = (CButton)Ui.Place(mdi, "CButton", 40, 30);
 				string seeded = EditScript(mdi, button, form =>
@@ -119,7 +111,7 @@ namespace Demo.Tests
 		[Fact]
 		public void RenamingAControlRenamesItsClickSub()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				CButton button = (CButton)Ui.Place(mdi, "CButton", 40, 30);
 				EditScript(mdi, button, form => null);
@@ -132,7 +124,7 @@ namespace Demo.Tests
 		[Fact]
 		public void RunModeRunsTheClickSubOrShowsTheScriptError()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				CButton button = (CButton)Ui.Place(mdi, "CButton", 40, 30);
 				CCheckBox check = (CCheckBox)Ui.Place(mdi, "CCheckBox", 40, 90);
@@ -149,7 +141,7 @@ namespace Demo.Tests
 		[Fact]
 		public void CustomPropertiesAreWrittenAndReadBack()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				frmDesigner frm = Active(mdi);
 				Ui.Place(mdi, "CButton", 40, 30);
@@ -166,7 +158,7 @@ namespace Demo.Tests
 		[Fact]
 		public void HelpAboutSetsTheToolTipWhenTheFirstComponentIsAToolTip()
 		{
-			using (frmMDI mdi = Start())
+			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
 				string path = Ui.TempFile();
 				File.WriteAllText(path, "<Object type=\"" + typeof(FormDesigner).AssemblyQualifiedName + "\" name=\"m_FormDesigner\">"

@@ -18,6 +18,17 @@ namespace Demo.Tests
 			return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
 		}
 
+		/// <summary>
+		/// Shows a demo's main window and opens a new designer window in it (File New).
+		/// </summary>
+		public static T Start<T>() where T : Form, new()
+		{
+			T mdi = new T();
+			mdi.Show();
+			Click(mdi, "mnuFileNew");
+			return mdi;
+		}
+
 		public static void Click(object mdi, string menuItem)
 		{
 			Field<MenuItem>(mdi, menuItem).PerformClick();
