@@ -149,7 +149,7 @@ Public Class frmDesigner
         Dim recurse As Boolean = False
 
         ' Read the name attribute
-        If Not node.Attributes("name") Is Nothing Then
+        If Not node.Attributes Is Nothing AndAlso Not node.Attributes("name") Is Nothing Then
             nodeName = node.Attributes("name").Value
         End If
 

@@ -207,6 +207,8 @@ Public Class frmMDI
 			If (dres = DialogResult.Cancel) Then
 				Return False
 			ElseIf (dres = DialogResult.Yes) Then
+				' Save works on the active window, so the window being closed is activated first.
+				frm.Activate()
 				OnFileSave(Nothing)
 				If (frm.IsDirty) Then
 					Return False

@@ -29,6 +29,8 @@ Public Class DesignerTests
             Assert.Equal("timer1", timer.Site.Name)
             Assert.Equal(1, designer.Controls.Count)
             Assert.Equal(2, designer.Container.Components.Count)
+            mdi.mnuEditDelete.PerformClick()
+            Assert.Equal(1, designer.Container.Components.Count)
         End Using
     End Sub
 
@@ -132,10 +134,12 @@ Public Class DesignerTests
             Dim path As String = TempFile()
             frm.SaveAs(path)
             Place(mdi, "Label", 40, 90)
-            Answer(DialogResult.Yes, Sub() mdi.mnuFileClose.PerformClick())
+            Dim other As frmDesigner = NewDesigner(mdi)
+            other.SaveAs(TempFile())
+            ' Yes saves the window being closed, also when another one is active (as on exit).
+            Answer(DialogResult.Yes, Sub() frm.Close())
             Assert.True(frm.IsDisposed)
             Assert.Contains("name=""label1""", File.ReadAllText(path))
-            Dim other As frmDesigner = NewDesigner(mdi)
             Place(mdi, "Button", 40, 30)
             Answer(DialogResult.No, Sub() mdi.mnuFileClose.PerformClick())
             Assert.True(other.IsDisposed)
