@@ -6,6 +6,7 @@ using System.ComponentModel.Design;
 using System.Windows.Forms;
 using System.Reflection;
 using System.IO;
+using System.Text.RegularExpressions;
 using Fenveza.Win.Demo.Scripting.Controls;
 using Fenveza.Win.Designer;
 using MSScriptControl;
@@ -159,6 +160,7 @@ namespace Fenveza.Win.Demo.Scripting
 				// With no file name yet this goes to SaveLayout with null; callers are expected to
 				// use SaveAs first.
 				m_FormDesigner.SaveLayout(m_filename);
+				m_FormDesigner.Dirty = false;
 				UpdateCaption();
 
 			}
@@ -250,10 +252,10 @@ namespace Fenveza.Win.Demo.Scripting
 					script = script.Replace(
 						Environment.NewLine + "_Click()", 
 						Environment.NewLine + newName + "_Click()");
-					// Every occurrence of the old name is replaced, not only the Sub header, so
-					// "button1" also changes inside "button10" or string literals.
+					// Only the old name's whole "<name>_Click" identifier is replaced, so "button10",
+					// other Subs and string literals keep their text.
 					if (oldName != null && oldName.Length > 0)
-						script = script.Replace(oldName, newName);					
+						script = Regex.Replace(script, @"\b" + Regex.Escape(oldName) + @"_Click\b", newName + "_Click");
 					control.Script = script;
 				}
 			}

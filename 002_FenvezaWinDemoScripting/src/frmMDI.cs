@@ -658,10 +658,11 @@ namespace Fenveza.Win.Demo.Scripting
                     return false;
                 if (result == DialogResult.Yes)
                 {
+                    // OnFileSave works on the active MDI child, so frm is activated first. If the
+                    // save did not clear the dirty flag, because the dialog was cancelled, the close
+                    // is refused.
+                    frm.Activate();
                     OnFileSave(null);
-                    // OnFileSave works on the active MDI child, not on frm. If the save did not
-                    // clear the dirty flag, because the dialog was cancelled or another child was
-                    // active, the close is refused.
                     if (frm.IsDirty)
                         return false;
                 }
@@ -766,15 +767,12 @@ namespace Fenveza.Win.Demo.Scripting
 
         private void OnViewToolbar(UICommand cmd)
         {
-            // Despite the command name, this shows the toolbox panel through its header checkbox.
-            // It only ever sets the box to checked and never toggles it.
-            m_chkToolbox.Checked = true;
+            m_toolbar.Visible = !m_toolbar.Visible;
         }
 
         private void OnUpdateViewToolbar(UICommand cmd)
         {
-            // The checkmark follows the toolbox checkbox, not the toolbar.
-            cmd.Checked = m_chkToolbox.Checked;
+            cmd.Checked = m_toolbar.Visible;
         }
 
         private void OnViewPropertiesWindow(UICommand cmd)

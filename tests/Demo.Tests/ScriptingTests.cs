@@ -65,8 +65,15 @@ namespace Demo.Tests
 				Assert.Equal(2, Ui.Designer(mdi).Controls.Count);
 				Ui.Place(mdi, "CCheckBox", 200, 30);
 				Assert.Equal(Path.GetFileName(path) + " has been modified, save?", Ui.Answer(DialogResult.Cancel, () => Ui.Click(mdi, "mnuFileClose")));
-				Assert.NotNull(mdi.ActiveMdiChild);
-				Ui.Answer(DialogResult.No, () => Ui.Click(mdi, "mnuFileExit"));
+				frmDesigner opened = Active(mdi);
+				Ui.Click(mdi, "mnuFileNew");
+				Active(mdi).SaveAs(Ui.TempFile());
+				Ui.Place(mdi, "CButton", 40, 30);
+				// Yes saves the window being closed, also when another one is active (as on exit).
+				Ui.Answer(DialogResult.Yes, () => opened.Close());
+				Assert.True(opened.IsDisposed);
+				Assert.Contains("name=\"cCheckBox1\"", File.ReadAllText(path));
+				Assert.NotNull(Ui.Answer(DialogResult.No, () => Ui.Click(mdi, "mnuFileExit")));
 				Assert.True(mdi.IsDisposed || !mdi.Visible);
 			}
 		}
@@ -117,7 +124,7 @@ namespace Demo.Tests
 				EditScript(mdi, button, form => null);
 				TypeDescriptor.GetProperties(button)["Name"].SetValue(button, "okButton");
 				Assert.StartsWith("Sub okButton_Click()", button.Script);
-				Assert.Contains("MsgBox \"okButton clicked.\"", button.Script);
+				Assert.Contains("MsgBox \"cButton1 clicked.\"", button.Script);
 			}
 		}
 

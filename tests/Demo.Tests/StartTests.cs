@@ -43,7 +43,7 @@ namespace Demo.Tests
 		}
 
 		[Fact]
-		public void ScriptingViewMenuTogglesStatusBarAndShowsPanels()
+		public void ScriptingViewMenuTogglesBarsAndShowsPanels()
 		{
 			using (Scripting.frmMDI mdi = new Scripting.frmMDI())
 			{
@@ -52,10 +52,9 @@ namespace Demo.Tests
 				Assert.False(Ui.Field<StatusBar>(mdi, "m_statubar").Visible);
 				CheckBox toolbox = Ui.Field<CheckBox>(mdi, "m_chkToolbox");
 				CheckBox properties = Ui.Field<CheckBox>(mdi, "m_chkPropertyWindow");
-				toolbox.Checked = false;
 				properties.Checked = false;
 				Ui.Click(mdi, "mnuViewToolbar");
-				Assert.True(toolbox.Checked && Ui.Field<MenuItem>(mdi, "mnuViewToolbar").Checked);
+				Assert.False(Ui.Field<ToolBar>(mdi, "m_toolbar").Visible || Ui.Field<MenuItem>(mdi, "mnuViewToolbar").Checked);
 				Ui.Click(mdi, "mnuViewPropertiesWindow");
 				Assert.True(Ui.Field<Panel>(mdi, "m_PropertyWindowBg").Visible);
 				toolbox.Checked = false;
