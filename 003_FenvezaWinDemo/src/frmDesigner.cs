@@ -220,7 +220,7 @@ namespace Fenveza.Win.Demo
 			string name = "";
 			bool bRecurse = false;
 			
-			if(node.Attributes["name"] != null)
+			if(node.Attributes != null && node.Attributes["name"] != null)
 				name = node.Attributes["name"].Value;
 				
 			if(node.Name.Equals("Object"))
@@ -482,9 +482,8 @@ namespace Fenveza.Win.Demo
 		{
 			try
 			{
-				// Unlike SaveAs, this does not clear the dirty flag, so the caption keeps its mark
-				// unless the designer clears the flag itself.
 				m_FormDesigner.SaveLayout(m_filename);
+				m_FormDesigner.Dirty = false;
 				UpdateCaption();
 			}
 			catch(Exception e)

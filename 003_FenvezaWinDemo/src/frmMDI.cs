@@ -331,6 +331,8 @@ namespace Fenveza.Win.Demo
 					return false;
 				if (result == DialogResult.Yes)
 				{
+					// OnFileSave works on the active window, so frm is activated first.
+					frm.Activate();
 					OnFileSave(null);
 					if (frm.IsDirty)
 						return false;

@@ -33,11 +33,14 @@ namespace Demo.Tests
 				Ui.Answer(DialogResult.OK, () => Ui.Click(mdi, "mnuFileOpen"));
 				Assert.Equal(2, Ui.Designer(mdi).Controls.Count);
 				Ui.Place(mdi, "Timer", 200, 30);
-				Assert.Equal(Path.GetFileName(path) + " has been modified, save?", Ui.Answer(DialogResult.Yes, () => Ui.Click(mdi, "mnuFileClose")));
-				Assert.Null(mdi.ActiveMdiChild);
-				Assert.Contains("name=\"timer1\"", File.ReadAllText(path));
+				Form opened = mdi.ActiveMdiChild;
 				Ui.Click(mdi, "mnuFileNew");
+				((frmDesigner)mdi.ActiveMdiChild).SaveAs(Ui.TempFile());
 				Ui.Place(mdi, "Button", 40, 30);
+				// Yes saves the window being closed, also when another one is active (as on exit).
+				Assert.Equal(Path.GetFileName(path) + " has been modified, save?", Ui.Answer(DialogResult.Yes, () => opened.Close()));
+				Assert.True(opened.IsDisposed);
+				Assert.Contains("name=\"timer1\"", File.ReadAllText(path));
 				Assert.NotNull(Ui.Answer(DialogResult.No, () => Ui.Click(mdi, "mnuFileExit")));
 				Assert.True(mdi.IsDisposed || !mdi.Visible);
 			}
