@@ -160,7 +160,7 @@ Public Class frmDesigner
             tn.ForeColor = Color.Green
             recurse = True
         ElseIf node.Name.Equals("Property") Then
-            Dim s As String = nodeName & " = " & node.InnerXml
+            Dim s As String
             ' The Controls property holds the child components, so it shows only its name and is
             ' drilled. Any other property shows its inner XML as its value: name "Text" with inner
             ' "Hello" gives "Text = Hello".

@@ -768,7 +768,6 @@ Public Class frmMDI
 	Private Sub PopupateToolbox()
 		For Each t As Type In m_toolTypes
 			Dim newImage As Bitmap = Nothing
-			Dim tool As New System.Drawing.Design.ToolboxItem(t)
 			Dim item As New _
 				ListViewItem()
 			' Retrieve and size the image

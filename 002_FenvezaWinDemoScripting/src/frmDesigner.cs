@@ -410,9 +410,6 @@ namespace Fenveza.Win.Demo.Scripting
 			// event in the designer...
 			if (!Designing) 
 			{
-				System.Type type = sender.GetType();
-				string typeName = type.Name;
-
 				Control control = (Control) sender;
 				string functionName = control.Name + "_Click";
 

@@ -952,9 +952,6 @@ namespace Fenveza.Win.Demo.Scripting
             foreach (Type type in m_toolTypes)
             {
                 Bitmap bitmap = null;
-                
-                System.Drawing.Design.ToolboxItem item;
-                item = new System.Drawing.Design.ToolboxItem(type);
 
                 ListViewItem listItem = new ListViewItem();
 
