@@ -216,7 +216,7 @@ namespace Fenveza.Win.Demo
 		/// </summary>
 		private void AddTreeNode(TreeNode parent, XmlNode node)
 		{
-			TreeNode text = null;
+			TreeNode treeNode = null;
 			string name = "";
 			bool bRecurse = false;
 			
@@ -228,44 +228,44 @@ namespace Fenveza.Win.Demo
 				// An "Object" element without a "type" attribute throws here, while a missing
 				// "name" attribute only leaves the label empty.
 				string type = node.Attributes["type"].Value;
-				text = new TreeNode("Component: " + name + " {" + type + "}");
-				text.ForeColor = Color.Green;
+				treeNode = new TreeNode("Component: " + name + " {" + type + "}");
+				treeNode.ForeColor = Color.Green;
 				bRecurse = true;
 			}
 			else if(node.Name.Equals("Property"))
 			{
-				string temp = null;
+				string nodeText = null;
 				if(name.Equals("Controls"))
 				{
 					bRecurse = true;
-					temp = name;
+					nodeText = name;
 				}
 				else
-					temp = name + " = " + node.InnerXml;
+					nodeText = name + " = " + node.InnerXml;
 
-				text = new TreeNode(temp);
-				text.ForeColor = Color.Gray;
+				treeNode = new TreeNode(nodeText);
+				treeNode.ForeColor = Color.Gray;
 			}
 			else
 			{
-				text = new TreeNode(node.Name);
-				text.ForeColor = Color.Blue;
+				treeNode = new TreeNode(node.Name);
+				treeNode.ForeColor = Color.Blue;
 				bRecurse = true;
 			}
 				
-			if(text != null)
+			if(treeNode != null)
 			{	
 				// Add ourselves
 				if(parent == null)
-					xmlTree.Nodes.Add(text);
+					xmlTree.Nodes.Add(treeNode);
 				else
-					parent.Nodes.Add(text);
+					parent.Nodes.Add(treeNode);
 				
 				if(bRecurse)
 				{
 					// String in the children
 					foreach( XmlNode child in node.ChildNodes )
-						AddTreeNode(text, child);	
+						AddTreeNode(treeNode, child);	
 				}
 			}
 		}
@@ -406,17 +406,17 @@ namespace Fenveza.Win.Demo
 				Control ctl = m_FormDesigner.Controls[0];
 				if(ctl != null)
 				{
-					System.ComponentModel.IExtenderProvider x = tip as System.ComponentModel.IExtenderProvider;
+					System.ComponentModel.IExtenderProvider extender = tip;
 					
-					MethodInfo mi = x.GetType().GetMethod("SetToolTip");
+					MethodInfo method = extender.GetType().GetMethod("SetToolTip");
 
 					try
 					{	
-						object[] arr = new object[2];
-						arr[0] = ctl;
-						arr[1] = "gold digger";
+						object[] args = new object[2];
+						args[0] = ctl;
+						args[1] = "gold digger";
 					
-						mi.Invoke(x, arr);
+						method.Invoke(extender, args);
 					}
 					catch(Exception ex)
 					{
