@@ -8,7 +8,7 @@ using Xunit;
 namespace Demo.Tests
 {
 	/// <summary>
-	/// The plain C# demo's jobs, through its own menus and windows.
+	/// What the plain C# demo does, through its own menus and windows.
 	/// </summary>
 	public class PlainTests
 	{

@@ -11,7 +11,7 @@ using Xunit;
 namespace Demo.Tests
 {
 	/// <summary>
-	/// The scripting demo's jobs, through its own menus, windows and property grid.
+	/// What the scripting demo does, through its own menus, windows and property grid.
 	/// </summary>
 	public class ScriptingTests
 	{

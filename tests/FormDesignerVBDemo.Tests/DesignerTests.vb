@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports Fenveza.Win.Designer
 
 ''' <summary>
-''' The VB demo's designer jobs: place, select, change, save, open, close, run mode, renaming and
+''' What the VB demo's designer does: place, select, change, save, open, close, run mode, renaming and
 ''' the tree and XML tabs, through its own menus and windows.
 ''' </summary>
 Public Class DesignerTests
