@@ -370,10 +370,10 @@ namespace Fenveza.Win.Demo.Scripting
 		public void SetToolTip()
 		{
 			// use the first component of the container as tooltip extender
-			ToolTip tooltip = m_FormDesigner.Container.Components[0] as ToolTip;
+			ToolTip tooltip = m_FormDesigner.Container.Components.Count > 0 ? m_FormDesigner.Container.Components[0] as ToolTip : null;
 			if (tooltip != null)
 			{
-				Control control = m_FormDesigner.Controls[0];
+				Control control = m_FormDesigner.Controls.Count > 0 ? m_FormDesigner.Controls[0] : null;
 				if (control != null)
 				{
 					// invoke the method using reflection just to demonstrate how we

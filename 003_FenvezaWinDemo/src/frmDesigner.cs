@@ -400,10 +400,10 @@ namespace Fenveza.Win.Demo
 			// This only acts when the first container component is a ToolTip, and it targets the
 			// first designer control; SetToolTip is called through reflection on the extender
 			// provider and any failure is written to debug output.
-			if(m_FormDesigner.Container.Components[0] is ToolTip)
+			if(m_FormDesigner.Container.Components.Count > 0 && m_FormDesigner.Container.Components[0] is ToolTip)
 			{
 				ToolTip tip = (ToolTip)m_FormDesigner.Container.Components[0];
-				Control ctl = m_FormDesigner.Controls[0];
+				Control ctl = m_FormDesigner.Controls.Count > 0 ? m_FormDesigner.Controls[0] : null;
 				if(ctl != null)
 				{
 					System.ComponentModel.IExtenderProvider extender = tip;

@@ -114,7 +114,10 @@ namespace Demo.Tests
 		{
 			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
+				// An empty window, and a ToolTip with no control: nothing happens.
+				Ui.Click(mdi, "mnuHelpAbout");
 				ToolTip tip = (ToolTip)Ui.Place(mdi, "ToolTip", 200, 30);
+				Ui.Click(mdi, "mnuHelpAbout");
 				Control button = (Control)Ui.Place(mdi, "Button", 40, 30);
 				Ui.Click(mdi, "mnuHelpAbout");
 				Assert.Equal("gold digger", tip.GetToolTip(button));

@@ -167,9 +167,15 @@ namespace Demo.Tests
 		{
 			using (frmMDI mdi = Ui.Start<frmMDI>())
 			{
+				// An empty window, and a ToolTip with no control: nothing happens.
+				Ui.Click(mdi, "mnuHelpAbout");
 				string path = Ui.TempFile();
-				File.WriteAllText(path, "<Object type=\"" + typeof(FormDesigner).AssemblyQualifiedName + "\" name=\"m_FormDesigner\">"
-					+ "<Object type=\"" + typeof(ToolTip).AssemblyQualifiedName + "\" name=\"toolTip1\" />"
+				string toolTip = "<Object type=\"" + typeof(FormDesigner).AssemblyQualifiedName + "\" name=\"m_FormDesigner\">"
+					+ "<Object type=\"" + typeof(ToolTip).AssemblyQualifiedName + "\" name=\"toolTip1\" />";
+				File.WriteAllText(path, toolTip + "</Object>");
+				Active(mdi).LoadLayout(path, true);
+				Ui.Click(mdi, "mnuHelpAbout");
+				File.WriteAllText(path, toolTip
 					+ "<Property name=\"Controls\"><Object type=\"" + typeof(CButton).AssemblyQualifiedName + "\" name=\"cButton1\" /></Property></Object>");
 				Active(mdi).LoadLayout(path, true);
 				Ui.Click(mdi, "mnuHelpAbout");
