@@ -298,7 +298,7 @@ Public Class frmDesigner
 
     Private Sub frmDesigner_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim frmParent As frmMDI = CType(MdiParent, frmMDI)
-        If frmParent IsNot Nothing Then
+        If frmParent IsNot Nothing AndAlso Not e.Cancel Then
             ' The parent decides whether this window may close.
             e.Cancel = Not frmParent.CanCloseForm(Me)
         End If

@@ -333,7 +333,7 @@ namespace Fenveza.Win.Demo.Scripting
 		private void frmDesigner_Closing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
 			frmMDI parent = this.MdiParent as frmMDI;
-			if (parent != null)
+			if (parent != null && !e.Cancel)
 				e.Cancel = !parent.CanCloseForm(this);
 		}
 

@@ -367,7 +367,7 @@ namespace Fenveza.Win.Demo
 		{			
 			frmMDI mdi = this.MdiParent as frmMDI;
 			// Allow the window to close, but, prompt the user to save it first
-			if(mdi != null)
+			if(mdi != null && !e.Cancel)
 				e.Cancel = !mdi.CanCloseForm(this);
 		}
 

@@ -41,7 +41,14 @@ namespace Demo.Tests
 				Assert.Equal(Path.GetFileName(path) + " has been modified, save?", Ui.Answer(DialogResult.Yes, () => opened.Close()));
 				Assert.True(opened.IsDisposed);
 				Assert.Contains("name=\"timer1\"", File.ReadAllText(path));
-				Assert.NotNull(Ui.Answer(DialogResult.No, () => Ui.Click(mdi, "mnuFileExit")));
+				Ui.Click(mdi, "mnuFileNew");
+				Ui.Place(mdi, "Button", 40, 30);
+				// Cancel at a prompt on exit keeps the program and every window open; no other window is asked.
+				Assert.Single(Ui.Answers(() => Ui.Click(mdi, "mnuFileExit"), null, DialogResult.Cancel, DialogResult.No));
+				Assert.True(mdi.Visible);
+				Assert.Equal(2, mdi.MdiChildren.Length);
+				Assert.All(mdi.MdiChildren, child => Assert.True(((frmDesigner)child).IsDirty));
+				Assert.Equal(2, Ui.Answers(() => Ui.Click(mdi, "mnuFileExit"), null, DialogResult.No, DialogResult.No).Length);
 				Assert.True(mdi.IsDisposed || !mdi.Visible);
 			}
 		}

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
 using System.Reflection;
@@ -87,21 +88,34 @@ namespace Demo.Tests
 		/// </summary>
 		public static string Answer(DialogResult result, Action action, Func<Form, string> read)
 		{
-			string shown = null;
+			string[] shown = Answers(action, read, result);
+			return shown.Length > 0 ? shown[0] : null;
+		}
+
+		/// <summary>
+		/// Runs action and answers the modal windows it opens, one after another, with results;
+		/// returns what each showed.
+		/// </summary>
+		public static string[] Answers(Action action, Func<Form, string> read, params DialogResult[] results)
+		{
+			List<string> shown = new List<string>();
+			Form answered = null;
 			Timer timer = new Timer();
 			timer.Interval = 50;
 			timer.Tick += delegate
 			{
 				foreach (Form form in Application.OpenForms)
-					if (form.Modal)
+					if (form.Modal && form != answered)
 					{
-						timer.Stop();
+						answered = form;
+						if (shown.Count + 1 == results.Length)
+							timer.Stop();
 						FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-						shown = read != null ? read(form) : text == null ? form.Text : (string)text.GetValue(form);
+						shown.Add(read != null ? read(form) : text == null ? form.Text : (string)text.GetValue(form));
 						if (text == null && form.AcceptButton != null)
 							((Button)form.AcceptButton).PerformClick(); // a file dialog takes its name only from its own OK button
 						else
-							form.DialogResult = result;
+							form.DialogResult = results[shown.Count - 1];
 						break;
 					}
 			};
@@ -109,7 +123,7 @@ namespace Demo.Tests
 			action();
 			timer.Stop();
 			timer.Dispose();
-			return shown;
+			return shown.ToArray();
 		}
 
 		/// <summary>

@@ -143,7 +143,16 @@ Public Class DesignerTests
             Place(mdi, "Button", 40, 30)
             Answer(DialogResult.No, Sub() mdi.mnuFileClose.PerformClick())
             Assert.True(other.IsDisposed)
-            mdi.mnuFileExit.PerformClick()
+            NewDesigner(mdi)
+            Place(mdi, "Button", 40, 30)
+            NewDesigner(mdi)
+            Place(mdi, "Button", 40, 30)
+            ' Cancel at a prompt on exit keeps the program and every window open; no other window is asked.
+            Assert.Single(Answers(Sub() mdi.mnuFileExit.PerformClick(), DialogResult.Cancel, DialogResult.No))
+            Assert.True(mdi.Visible)
+            Assert.Equal(2, mdi.MdiChildren.Length)
+            Assert.All(mdi.MdiChildren, Sub(child) Assert.True(CType(child, frmDesigner).IsDirty))
+            Assert.Equal(2, Answers(Sub() mdi.mnuFileExit.PerformClick(), DialogResult.No, DialogResult.No).Length)
             Assert.True(mdi.IsDisposed OrElse Not mdi.Visible)
         End Using
     End Sub

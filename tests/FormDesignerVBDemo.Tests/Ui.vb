@@ -53,20 +53,30 @@ Public Module Ui
     ''' Runs action and answers the modal window it opens with result; returns the message shown.
     ''' </summary>
     Public Function Answer(result As DialogResult, action As Action) As String
-        Dim shown As String = Nothing
+        Dim shown As String() = Answers(action, result)
+        Return If(shown.Length > 0, shown(0), Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Runs action and answers the modal windows it opens, one after another, with results; returns the messages shown.
+    ''' </summary>
+    Public Function Answers(action As Action, ParamArray results As DialogResult()) As String()
+        Dim shown As New System.Collections.Generic.List(Of String)
+        Dim answered As Form = Nothing
         Dim timer As New Timer()
         timer.Interval = 50
         AddHandler timer.Tick, Sub()
                                    For Each frm As Form In Application.OpenForms
-                                       If frm.Modal Then
-                                           timer.Stop()
+                                       If frm.Modal AndAlso frm IsNot answered Then
+                                           answered = frm
+                                           If shown.Count + 1 = results.Length Then timer.Stop()
                                            Dim text As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                           shown = If(text Is Nothing, frm.Text, CStr(text.GetValue(frm)))
+                                           shown.Add(If(text Is Nothing, frm.Text, CStr(text.GetValue(frm))))
                                            If text Is Nothing AndAlso frm.AcceptButton IsNot Nothing Then
                                                ' A file dialog takes its name only from its own OK button.
                                                CType(frm.AcceptButton, Button).PerformClick()
                                            Else
-                                               frm.DialogResult = result
+                                               frm.DialogResult = results(shown.Count - 1)
                                            End If
                                            Exit For
                                        End If
@@ -76,7 +86,7 @@ Public Module Ui
         action()
         timer.Stop()
         timer.Dispose()
-        Return shown
+        Return shown.ToArray()
     End Function
 
     Public Function TempFile() As String
